@@ -67,7 +67,7 @@ Public Class ExcelWorksheet
         If row <= Rows.Count AndAlso column <= Rows(row - 1).Length Then
             value = Rows(row - 1)(column - 1)
         End If
-        Return New ExcelRange(If(TypeOf value Is DBNull, Nothing, value))
+        Return New ExcelRange(value)
     End Function
 
 End Class

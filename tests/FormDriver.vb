@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.Threading
-
 ' Shows Form1 as the program builds it on a thread of its own and answers its message boxes, which
 ' are modal under Mono too.
 Public Class FormDriver
@@ -8,7 +5,7 @@ Public Class FormDriver
     Public ReadOnly Messages As New List(Of String)
     ' The answer to the overwrite question; every other box is answered OK.
     Public OverwriteAnswer As DialogResult = DialogResult.No
-    ' Called on every tick of the answering timer, also while a run pumps messages.
+    ' Called on every tick of the answering timer, which ticks while a modal dialog is open.
     Public WhileRunning As Action(Of Form1)
 
     Public Sub Run(action As Action(Of Form1))
@@ -31,7 +28,6 @@ Public Class FormDriver
                         Application.DoEvents()
                         action(form)
                     End Using
-                    If failure IsNot Nothing Then Return
                 Catch ex As Exception
                     failure = ex
                 End Try
