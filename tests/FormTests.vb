@@ -22,12 +22,14 @@ Public Class FormTests
         Using files As New TestFiles()
             Dim pdfPath As String = files.MakePdf("browse.pdf", 1)
             Dim filtered As Boolean = False
+            Dim startFolder As String = Nothing
             Driver.WhileRunning =
                 Sub(form)
                     For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                         If dialog IsNot form AndAlso dialog.Visible AndAlso dialog.AcceptButton IsNot Nothing Then
                             Dim boxes As ComboBox() = dialog.Controls.OfType(Of ComboBox)().ToArray()
                             filtered = boxes.Any(Function(box) box.Text = "PDFファイル (*.pdf)")
+                            startFolder = boxes.Single(Function(box) box.GetType().Name = "DirComboBox").Text
                             boxes.Single(Function(box) box.DropDownStyle = ComboBoxStyle.DropDown).Text = pdfPath
                             dialog.AcceptButton.PerformClick()
                         End If
@@ -35,10 +37,12 @@ Public Class FormTests
                 End Sub
             Driver.Run(
                 Sub(form)
+                    FormDriver.Find(Of TextBox)(form, "TextBox1").Text = files.MakePdf("earlier.pdf", 1)
                     FormDriver.Find(Of Button)(form, "ButtonBrowse").PerformClick()
                     Assert.Equal(pdfPath, FormDriver.Find(Of TextBox)(form, "TextBox1").Text)
                 End Sub)
             Assert.True(filtered)
+            Assert.Equal(Path.GetFileName(files.Folder), startFolder)
         End Using
     End Sub
 
