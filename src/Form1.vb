@@ -621,7 +621,7 @@ Public Class Form1
 
                 Try
                     If jso IsNot Nothing Then
-                        jso.eval("out.closeDoc(false);")
+                        jso.eval("out.closeDoc(true);")
                     End If
                 Catch
                 End Try
@@ -655,7 +655,7 @@ Public Class Form1
                 Next
 
                 Try
-                    If File.Exists(outputPath) Then
+                    If Not replaceExisting AndAlso File.Exists(outputPath) Then
                         File.Delete(outputPath)
                     End If
                 Catch
@@ -862,8 +862,16 @@ Public Class Form1
         Finally
 
             ' This runs on every exit from the Try, including the early Returns for a declined
-            ' overwrite or invalid settings, so the controls are always re-enabled.
+            ' overwrite or invalid settings, so the controls are always re-enabled and the temp
+            ' folder is removed.
             SetReadyState()
+
+            Try
+                If Directory.Exists(tempDir) Then
+                    Directory.Delete(tempDir, True)
+                End If
+            Catch
+            End Try
 
             ' 変換完了またはエラー後も、進捗表示は待機中に戻す
             If completed Then

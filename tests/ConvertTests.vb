@@ -95,7 +95,7 @@ Public Class ConvertTests
 
             ' Timers do not tick inside Application.DoEvents under Mono, so the click comes when the
             ' run reports that the settings are read and the PDF work begins.
-            Convert(pdfPath,
+            Dim cancelAtPdfWork As Action(Of Form1) =
                 Sub(form)
                     Dim status As Label = FormDriver.Find(Of Label)(form, "Label1")
                     AddHandler status.TextChanged,
@@ -104,11 +104,21 @@ Public Class ConvertTests
                                 FormDriver.Find(Of Button)(form, "ButtonCancel").PerformClick()
                             End If
                         End Sub
-                End Sub)
+                End Sub
+            Convert(pdfPath, cancelAtPdfWork)
 
             Assert.Equal({"キャンセル: PDFの変換をキャンセルしました。"}, Driver.Messages)
             Assert.False(File.Exists(OutputOf(pdfPath)))
             Assert.Empty(TestFiles.TempFolders().Except(before).SelectMany(Function(folder) Directory.GetFiles(folder)))
+
+            ' An earlier output that the user agreed to replace is kept, as no new one was saved.
+            File.WriteAllText(OutputOf(pdfPath), "older output")
+            Driver.Messages.Clear()
+            Driver.OverwriteAnswer = DialogResult.Yes
+            Convert(pdfPath, cancelAtPdfWork)
+
+            Assert.Equal("キャンセル: PDFの変換をキャンセルしました。", Driver.Messages.Last())
+            Assert.Equal("older output", File.ReadAllText(OutputOf(pdfPath)))
         End Using
     End Sub
 
