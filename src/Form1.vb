@@ -334,8 +334,7 @@ Public Class Form1
                                 ' Its result is discarded and the size is parsed again in the page
                                 ' loop. Any unknown size stops the whole run before Acrobat is
                                 ' started.
-                                Dim sizeInfo As Tuple(Of Double, Double) =
-                            GetPaperSizeMm(sizeText)
+                                GetPaperSizeMm(sizeText)
 
                             Catch ex As Exception
 
@@ -358,14 +357,10 @@ Public Class Form1
                                 Return
                             End Try
 
-                            If 1 = 1 Then
-
-                                ' Assigning through the indexer lets a later row for the same page
-                                ' replace an earlier one instead of failing, so the last row in
-                                ' the sheet wins.
-                                convertSettings(pageNo) = sizeText
-
-                            End If
+                            ' Assigning through the indexer lets a later row for the same page
+                            ' replace an earlier one instead of failing, so the last row in
+                            ' the sheet wins.
+                            convertSettings(pageNo) = sizeText
 
                             r += 1
 
