@@ -160,7 +160,6 @@ Public Class Form1
         Dim outputPath As String = ""
         Dim settingsPath As String = ""
         Dim totalPages As Integer = 0
-        Dim completed As Boolean = False
         Dim replaceExisting As Boolean = False
 
         Dim tempPdfPaths As New List(Of String)
@@ -766,8 +765,6 @@ Public Class Form1
 
             Next
 
-            completed = True
-
             Dim resultMessage As String =
             "PDFのサイズ変更が完了しました。" &
             Environment.NewLine &
@@ -869,13 +866,8 @@ Public Class Form1
             End Try
 
             ' 変換完了またはエラー後も、進捗表示は待機中に戻す
-            If completed Then
-                Label1.Text = "待機中"
-                ProgressBar1.Value = 0
-            Else
-                Label1.Text = "待機中"
-                ProgressBar1.Value = 0
-            End If
+            Label1.Text = "待機中"
+            ProgressBar1.Value = 0
 
             Application.DoEvents()
 
