@@ -18,7 +18,7 @@ Public Class Form1
     End Sub
 
     '入力欄へPDFをドラッグしている時の処理
-    Private Sub TxtPath_DragEnter(sender As Object, e As DragEventArgs) Handles TextBox1.DragEnter
+    Private Sub TextBox1_DragEnter(sender As Object, e As DragEventArgs) Handles TextBox1.DragEnter
 
         If Not e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.None
@@ -48,7 +48,7 @@ Public Class Form1
     End Sub
 
     '入力欄へPDFをドロップした時の処理
-    Private Sub TxtPath_DragDrop(sender As Object, e As DragEventArgs) Handles TextBox1.DragDrop
+    Private Sub TextBox1_DragDrop(sender As Object, e As DragEventArgs) Handles TextBox1.DragDrop
 
         If Not e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Return
@@ -534,7 +534,7 @@ Public Class Form1
                 ex.Message)
                 End Try
 
-                Dim acrobatPath As String =
+                Dim tempAcrobatPath As String =
             ToAcrobatPath(tempOutputPath)
 
                 ' Acrobat上で一時PDFを作成する
@@ -580,7 +580,7 @@ Public Class Form1
 
                 ' 一時PDFを上書き保存する
                 Dim saveTempCode As String =
-        "temp.saveAs(""" & acrobatPath & """);"
+        "temp.saveAs(""" & tempAcrobatPath & """);"
 
                 jso.eval(saveTempCode)
 
@@ -592,7 +592,7 @@ Public Class Form1
                 Dim replaceCode As String =
         "out.replacePages({" &
         "nPage:" & addPageIndex.ToString() & "," &
-        "cPath:""" & acrobatPath & """," &
+        "cPath:""" & tempAcrobatPath & """," &
         "nStart:0," &
         "nEnd:0" &
         "});"
